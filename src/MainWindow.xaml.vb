@@ -159,12 +159,6 @@ Partial Public Class MainWindow
 
         Label18.Content = "West"
         Label17.Content = "East"
-        ' Reloads the deal sound, because click and result sounds replace splayer during a hand
-        ' and DealNewGame plays whatever splayer holds.
-        If My.Settings.UseSound = True Then
-            splayer = New SoundPlayer("AfterVelcro-004.wav")
-            splayer.Load()
-        End If
 
     End Sub
 
@@ -568,8 +562,9 @@ Partial Public Class MainWindow
         _West.CurrentDeck = d
         _East.CurrentDeck = d
         If My.Settings.UseSound = True Then
-            ' PlaySync blocks the UI thread until the sound ends. splayer must already hold a
-            ' loaded player; wndPlay_Loaded and PlayNextHand load it when UseSound is on.
+            ' PlaySync blocks the UI thread until the sound ends. The deal sound is made here,
+            ' since click and result sounds replace splayer and sound may have been off before.
+            splayer = New SoundPlayer("AfterVelcro-004.wav")
             splayer.PlaySync()
         End If
 
@@ -757,10 +752,6 @@ Partial Public Class MainWindow
 
             My.Windows.OptionsWindow.Show()
         End If
-        If My.Settings.UseSound = True Then
-            splayer = New SoundPlayer("AfterVelcro-004.wav")
-            splayer.Load()
-        End If
     End Sub
 #End Region
 
@@ -841,6 +832,7 @@ Partial Public Class MainWindow
             exchange = True
             Xin = 0
             Xout = 0
+            ReDim IndexIn(5), IndexOut(5)
             played = False
             btnExchange.Content = "Exchange(0)"
             btnExchange.Visibility = Windows.Visibility.Visible
@@ -926,9 +918,9 @@ Partial Public Class MainWindow
             k.To = 210
             sender.BeginAnimation(Canvas.TopProperty, k)
             Xin = Xin - 1
-            If Xin > 0 Then
-                IndexIn(Xin - 1) = Right(sender.Name, 1)
-            End If
+            ' Frees this card's own slot: the last chosen card moves into it.
+            IndexIn(Array.IndexOf(IndexIn, CInt(Right(sender.Name, 1)))) = IndexIn(Xin)
+            IndexIn(Xin) = 0
         End If
         If Xin = Xout Then
             btnExchange.Content = "Exchange(" + CStr(Xin) + ")"
@@ -992,15 +984,15 @@ Partial Public Class MainWindow
                 ' Stores the 1-based number from the name, e.g. "ppb17" gives 17, which maps to
                 ' _You.Hand.Cards(16).
                 IndexOut(Xout - 1) = Mid(sender.Name, 4)
-            Else
-                ' Do something if the Opacity is not equal to 1
+            ElseIf img.Opacity <> 1 Then
+                ' Taking a chosen card back. A seventh unchosen card comes to neither branch.
                 img.Opacity = 1
                 k.To = 420
                 img.BeginAnimation(Canvas.TopProperty, k)
                 Xout = Xout - 1
-                If Xout > 0 Then
-                    IndexOut(Xout - 1) = Mid(img.Name, 4)
-                End If
+                ' Frees this card's own slot: the last chosen card moves into it.
+                IndexOut(Array.IndexOf(IndexOut, CInt(Mid(img.Name, 4)))) = IndexOut(Xout)
+                IndexOut(Xout) = 0
 
             End If
             ' The exchange button shows only when as many hand cards as kitty cards are selected.
@@ -1151,7 +1143,9 @@ Partial Public Class MainWindow
             If trick(0).FaceVal = CardGameFramework.FaceValue.Fool Then ss = trick(1).Suit
             If _You.Hand.ContainsSuit(ss) Then
 
-                Dim vpv As Integer = 0
+                ' vpv is the best card of the led suit on the table: the lead, unless the second
+                ' card is of its suit and higher.
+                Dim vpv As Integer = trick(0).PlayValue
 
                 If trick(0).FaceVal = CardGameFramework.FaceValue.Fool Then
                     vpv = trick(1).PlayValue
@@ -1172,7 +1166,7 @@ Partial Public Class MainWindow
                 For x = 0 To _You.Hand.NumCards - 1
                     If _You.Hand.Cards(x).Suit = ss And _You.Hand.Cards(x).PlayValue > vpv Then tt = True
                 Next
-                If tt = False Then Found = True
+                If tt = False And vc.Suit = ss Then Found = True
 
                 Return Found
             End If

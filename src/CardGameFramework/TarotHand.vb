@@ -63,12 +63,12 @@ Public Class TarotHand
             If thisCard.Suit = Suit.Trumps Then
                 If thisCard.FaceVal > FaceValue.Sixteen Then hitrumpcount = hitrumpcount + 1
                 If thisCard.FaceVal < FaceValue.Six And thisCard.FaceVal > FaceValue.Fool Then lotrumpcount = lotrumpcount + 1
-                If thisCard.FaceVal = FaceValue.Fool Or thisCard.FaceVal = FaceValue.TwentyOne Or thisCard.FaceVal = FaceValue.Ace Then tarottrump = tarottrump + 1
+                If thisCard.FaceVal = FaceValue.TwentyOne Or thisCard.FaceVal = FaceValue.Ace Then tarottrump = tarottrump + 1
 
             End If
-            ' Kings of every suit count toward the tarot group, along with the trumps counted
-            ' above.
-            If thisCard.FaceVal = FaceValue.King Then
+            ' Kings of every suit and the Fool, which has a suit of its own, count toward the
+            ' tarot group, along with the trumps counted above.
+            If thisCard.FaceVal = FaceValue.King Or thisCard.FaceVal = FaceValue.Fool Then
                 tarottrump = tarottrump + 1
             End If
 
