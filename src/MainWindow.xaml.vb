@@ -344,10 +344,10 @@ Partial Public Class MainWindow
             If c.Suit <> CardGameFramework.Suit.Trumps And c.FaceVal = CardGameFramework.FaceValue.King Then ss = "King"
 
 
-            ' CfromTag parses this "<face> <suit>" tag back into a card when the image is clicked.
-            ' Changing the format breaks ppb1_Click.
+            ' CfromTag parses this "<face> <suit>" tag back into a card when the image is clicked,
+            ' and the Fool's tag is just "Fool". Changing the format breaks ppb1_Click.
             pb.Tag = ss + " " + c.Suit.ToString
-            If c.FaceVal = CardGameFramework.FaceValue.Fool Then ss = "Fool"
+            If c.FaceVal = CardGameFramework.FaceValue.Fool Then pb.Tag = "Fool"
         Catch
             MsgBox("Card images are not loading correctly.  Make sure all card images are in the right location.")
         End Try
@@ -816,7 +816,7 @@ Partial Public Class MainWindow
 
         Next ccount
 
-        anim = Me.FindResource("DealYou")
+        anim = CType(Me.FindResource("DealYou"), Storyboard).Clone()
         AddHandler anim.Completed, AddressOf s_Completed
 
         Dim i As Integer
@@ -1012,7 +1012,7 @@ Partial Public Class MainWindow
                 Dim wimg As Image
                 Dim lft As Double
 
-                anim = Me.FindResource("PlayYou")
+                anim = CType(Me.FindResource("PlayYou"), Storyboard).Clone()
                 AddHandler anim.Completed, AddressOf sy_Completed
 
                 trick.Add(card)
@@ -1964,11 +1964,10 @@ Partial Public Class MainWindow
                         If c.PlayValue < p1 Then
                             p1 = c.PlayValue
                             ssuit = c.Suit
-
+                            vface = c.FaceVal
                         End If
                     Next
 
-                    vface = p1
                     cardfound = True
                 End If
 
@@ -2007,10 +2006,9 @@ Partial Public Class MainWindow
                             If c.PlayValue < p1 Then
                                 p1 = c.PlayValue
                                 ssuit = c.Suit
-
+                                vface = c.FaceVal
                             End If
                         Next
-                        vface = p1
                     End If
                 End If
             End If
@@ -2147,7 +2145,7 @@ Partial Public Class MainWindow
             Else
                 Dim ix As Integer = 1000
                 For x = p.Hand.NumCards - 1 To 0 Step -1
-                    If p.Hand.Cards(x).PlayValue < ix And cardfound = False Then
+                    If p.Hand.Cards(x).PlayValue < ix Then
                         ix = p.Hand.Cards(x).PlayValue
                         index = x
                         cardfound = True
@@ -2205,7 +2203,7 @@ Partial Public Class MainWindow
 
             If Leader <> "You" Then
                 Dim k As Storyboard
-                k = Me.FindResource("PlayEast")
+                k = CType(Me.FindResource("PlayEast"), Storyboard).Clone()
                 AddHandler k.Completed, AddressOf sc_Completed
                 Me.BeginStoryboard(k)
                 ppbe.Visibility = Windows.Visibility.Visible
@@ -2213,8 +2211,9 @@ Partial Public Class MainWindow
         Else
             LoadCard(ppbw, p.Hand.Cards(index))
             Dim k As Storyboard
-            k = Me.FindResource("PlayEastThenWest")
-            ' Continue appears only after the third card's animation ends, in sc_Completed.
+            k = CType(Me.FindResource("PlayEastThenWest"), Storyboard).Clone()
+            ' Continue appears only after the third card's animation ends, in sc_Completed. The
+            ' handler goes on a copy, so it neither piles up nor fires for PlaySecond.
             AddHandler k.Completed, AddressOf sc_Completed
             Me.BeginStoryboard(k)
             ppbw.Visibility = Windows.Visibility.Visible

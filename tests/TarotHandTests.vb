@@ -88,6 +88,17 @@ Public Class TarotHandTests
     End Sub
 
     <Fact>
+    Public Sub GetMeldKeepsRunsOfNeighbouringSuitsApart()
+        ' Sorted, the Spades Three, Two and Ace sit just before the Clubs King, Queen and Knight:
+        ' two runs of three, not one of six. Middle trumps fill the hand without meld.
+        Dim middle = {"Six", "Seven", "Eight", "Nine", "Ten", "Eleven", "Twelve", "Thirteen", "Fourteen", "Fifteen", "Sixteen"}
+        Dim hand = HandWith(middle.Select(Function(f) f + " of Trumps").Concat(
+            {"Three of Spades", "Two of Spades", "Ace of Spades", "King of Clubs", "Queen of Clubs", "Knight of Clubs"}).ToArray())
+        hand.GetMeld(hand)
+        Assert.Equal(0, hand.Seq4)
+    End Sub
+
+    <Fact>
     Public Sub GetMeldScoresNothingForAHandWithNoMeld()
         Dim hand = HandWith()
         hand.GetMeld(hand)

@@ -17,8 +17,8 @@ Public Class Card
     End Sub
 
     ''' <summary>
-    ''' The name a player reads, e.g. "King of Hearts". The Fool is just "Fool", since CfromTag
-    ''' rebuilds it with another suit and ppb1_Click matches cards by this name.
+    ''' The name a player reads, e.g. "King of Hearts", and ppb1_Click matches cards by it. The
+    ''' Fool is just "Fool".
     ''' </summary>
     Public Overrides Function ToString() As String
         If FaceVal = FaceValue.Fool Then Return "Fool"

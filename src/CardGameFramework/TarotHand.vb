@@ -122,7 +122,7 @@ Public Class TarotHand
         alloccurances = ""
 
         ' Each same-suit neighbour pair adds "a" when play value drops by exactly 1, otherwise
-        ' "/". Pairs of different suits add nothing.
+        ' "/". Pairs of different suits add "/" too, so runs of two suits stay apart.
         For X As Integer = 1 To 23
             If otherHand.Cards(X).Suit = otherHand.Cards(X - 1).Suit Then
                 If otherHand.Cards(X).PlayValue = otherHand.Cards(X - 1).PlayValue - 1 Then
@@ -133,6 +133,8 @@ Public Class TarotHand
 
                 End If
 
+            Else
+                alloccurances = alloccurances & "/"
             End If
         Next
 
