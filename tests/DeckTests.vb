@@ -46,7 +46,7 @@ Public Class DeckTests
         Assert.Contains("Twelve of Trumps", names)
         ' Card tags store the face by name: Fool, Ace to King and Eleven to TwentyOne, 26 in all.
         Assert.Equal(26, cards.Select(Function(c) c.FaceVal.ToString()).Distinct().Count())
-        ' CfromTag rebuilds the Fool as a Club; ppb1_Click still finds it by name.
+        ' The Fool is named by its face alone, whatever suit it holds.
         Assert.Equal("Fool", New Card(Suit.Clubs, FaceValue.Fool, 0, True).ToString())
         Assert.Contains("Fool", names)
     End Sub
