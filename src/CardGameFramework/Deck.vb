@@ -9,13 +9,13 @@ Public Class Deck
     ''' <summary>
     ''' Draw removes from the front, so the list shrinks and every later index shifts down by one.
     ''' </summary>
-    Protected _cards As Global.System.Collections.Generic.List(Of Card)
+    Protected _cards As List(Of Card)
 
     ''' <summary>
     ''' Positions are zero-based into the cards still left. An index at or beyond that count throws
     ''' from the list.
     ''' </summary>
-    Default Public ReadOnly Property _position(ByVal position As Integer) As Card
+    Default Public ReadOnly Property Item(ByVal position As Integer) As Card
         Get
             Return _cards(position)
         End Get
@@ -124,9 +124,9 @@ Public Class Deck
     ''' throws ArgumentOutOfRangeException.
     ''' </summary>
     Public Function Draw() As Card
-        Dim Card1 As Card = _cards(0)
+        Dim topCard As Card = _cards(0)
         _cards.RemoveAt(0)
-        Return Card1
+        Return topCard
     End Function
 
     ''' <summary>

@@ -9,7 +9,7 @@ Public Class Hand
     ''' Starts empty. The Cards setter replaces this list object, so a caller still holding the old
     ''' list no longer sees the hand.
     ''' </summary>
-    Protected _cardsProp As Global.System.Collections.Generic.List(Of Card) = New Generic.List(Of Card)
+    Protected _cards As List(Of Card) = New List(Of Card)
     Private _lotrump As Integer
     Private _hitrump As Integer
     Private _tarottrump As Integer
@@ -20,18 +20,18 @@ Public Class Hand
     ''' <summary>
     ''' Returns the live list, so changes through it change the hand.
     ''' </summary>
-    Public Property Cards() As Generic.List(Of Card)
+    Public Property Cards() As List(Of Card)
         Get
-            Return _cardsProp
+            Return _cards
         End Get
-        Set(ByVal value As Global.System.Collections.Generic.List(Of Card))
-            _cardsProp = value
+        Set(ByVal value As List(Of Card))
+            _cards = value
         End Set
     End Property
 
     Public ReadOnly Property NumCards() As Integer
         Get
-            Return _cardsProp.Count
+            Return _cards.Count
         End Get
     End Property
 
@@ -102,7 +102,7 @@ Public Class Hand
     ''' </summary>
     Public Function ContainsCard(ByVal mysuit As Suit, ByVal item As FaceValue) As Boolean
 
-        For Each i As Card In _cardsProp
+        For Each i As Card In _cards
             If i.FaceVal = item And i.Suit = mysuit Then
                 Return True
             End If
@@ -113,7 +113,7 @@ Public Class Hand
     Public Function ContainsSuit(ByVal mysuit As Suit) As Boolean
 
 
-        For Each i As Card In _cardsProp
+        For Each i As Card In _cards
             If i.Suit = mysuit Then
                 Return True
             End If
@@ -126,7 +126,7 @@ Public Class Hand
     ''' </summary>
     Public Function CountSuit(ByVal mysuit As Suit) As Integer
         Dim suitcount As Integer = 0
-        For Each i As Card In _cardsProp
+        For Each i As Card In _cards
             If i.Suit = mysuit Then
                 suitcount = suitcount + 1
             End If
