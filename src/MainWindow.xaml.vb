@@ -536,14 +536,9 @@ Partial Public Class MainWindow
         ' in all.
         For PlayerNum = 0 To 23
 
-            Dim tcard = d.Draw()
-            _You.Hand.Cards.Add(tcard)
-
-            Dim tcard2 = d.Draw()
-            _East.Hand.Cards.Add(tcard2)
-
-            Dim tcard3 = d.Draw()
-            _West.Hand.Cards.Add(tcard3)
+            _You.Hand.Cards.Add(d.Draw())
+            _East.Hand.Cards.Add(d.Draw())
+            _West.Hand.Cards.Add(d.Draw())
 
         Next PlayerNum
 
@@ -555,8 +550,7 @@ Partial Public Class MainWindow
 
         _newHand = True
         For c = 0 To 5
-            Dim tcard = d.Draw()
-            _dog.Hand.Cards.Add(tcard)
+            _dog.Hand.Cards.Add(d.Draw())
         Next
         _You.CurrentDeck = d
         _West.CurrentDeck = d
@@ -627,7 +621,7 @@ Partial Public Class MainWindow
 
 
         For x = 0 To 23
-            val(x) = aHand.Cards(x).Suit + CType(aHand.Cards(x).PlayValue, Integer)
+            val(x) = aHand.Cards(x).Suit + aHand.Cards(x).PlayValue
         Next x
 
 
@@ -1289,14 +1283,11 @@ Partial Public Class MainWindow
 
 #Region "MeldShow"
     Private Sub ShowMeld()
-        Dim vanim As New Storyboard
-        vanim = Me.FindResource("PYouShow")
+        Dim vanim As Storyboard = Me.FindResource("PYouShow")
 
-        Dim eanim As New Storyboard
-        eanim = Me.FindResource("PEastShow")
+        Dim eanim As Storyboard = Me.FindResource("PEastShow")
 
-        Dim wanim As New Storyboard
-        wanim = Me.FindResource("PWestShow")
+        Dim wanim As Storyboard = Me.FindResource("PWestShow")
 
         ' Each player's meld is the sum of the six parts from GetMeld, written to the meld label.
         _You.Hand.GetMeld(_You.Hand)
@@ -1453,14 +1444,11 @@ Partial Public Class MainWindow
             End If
         Next
 
-        Dim eanim As New Storyboard
-        eanim = Me.FindResource("PYouShow")
+        Dim eanim As Storyboard = Me.FindResource("PYouShow")
 
-        Dim sanim As New Storyboard
-        sanim = Me.FindResource("PEastShow")
+        Dim sanim As Storyboard = Me.FindResource("PEastShow")
 
-        Dim wanim As New Storyboard
-        wanim = Me.FindResource("PWestShow")
+        Dim wanim As Storyboard = Me.FindResource("PWestShow")
 
         ' winner is a seat offset from the leader in the order You, East, West. Case 0 reads the
         ' Leader field, but the only caller passes Leader as Lead, so both agree.
@@ -1757,7 +1745,7 @@ Partial Public Class MainWindow
         DiamondC = p.Hand.CountSuit(CardGameFramework.Suit.Diamonds)
         tc = p.Hand.CountSuit(CardGameFramework.Suit.Trumps)
         Dim n As Integer
-        Dim vface = New CardGameFramework.FaceValue
+        Dim vface As CardGameFramework.FaceValue
         Dim Ssuit As CardGameFramework.Suit
 
         ' Ssuit is the longest plain suit. Each check overwrites the last, so ties go to Diamonds,
@@ -2267,7 +2255,7 @@ Partial Public Class MainWindow
             ' leaves for each that arrives, so the hand stays at 24.
             For c = 0 To 23
                 If p.Hand.Cards(c).PlayValue < p1 AndAlso p.Hand.Cards(c).Suit <> CardGameFramework.Suit.Fool Then
-                    p1 = CType(p.Hand.Cards(c).PlayValue, Integer)
+                    p1 = p.Hand.Cards(c).PlayValue
                     n = c
                 End If
             Next
