@@ -1103,16 +1103,16 @@ Partial Public Class MainWindow
                     Found = True
                     Return Found
                 Else
-                    Dim BetterdCard = False
+                    Dim BetterCard = False
                     For x = 0 To _You.Hand.NumCards - 1
                         ' A lower card of the led suit is refused while you hold one that beats
                         ' the lead. E.g. on a led Ten of Clubs (10), holding the Jack (11) makes
                         ' the Two of Clubs invalid.
                         If _You.Hand.Cards(x).Suit = trick(0).Suit And _You.Hand.Cards(x).PlayValue > trick(0).PlayValue Then
-                            BetterdCard = True
+                            BetterCard = True
                         End If
                     Next
-                    If BetterdCard = False Then
+                    If BetterCard = False Then
                         Found = True
                         Return Found
                     End If
@@ -1444,9 +1444,9 @@ Partial Public Class MainWindow
             End If
         Next
 
-        Dim eanim As Storyboard = Me.FindResource("PYouShow")
+        Dim vanim As Storyboard = Me.FindResource("PYouShow")
 
-        Dim sanim As Storyboard = Me.FindResource("PEastShow")
+        Dim eanim As Storyboard = Me.FindResource("PEastShow")
 
         Dim wanim As Storyboard = Me.FindResource("PWestShow")
 
@@ -1469,13 +1469,13 @@ Partial Public Class MainWindow
                 YTrickPoints = YTrickPoints + Addpoints
                 PYou.Content = CStr(Addpoints)
                 PYou.Visibility = Windows.Visibility.Visible
-                Me.BeginStoryboard(eanim)
+                Me.BeginStoryboard(vanim)
                 LYTotal.Content = CType(YTrickPoints + CType(LYMeld.Content, Integer), String)
             Case "East"
                 ETrickPoints = ETrickPoints + Addpoints
                 PEast.Content = CStr(Addpoints)
                 PEast.Visibility = Windows.Visibility.Visible
-                Me.BeginStoryboard(sanim)
+                Me.BeginStoryboard(eanim)
                 LETotal.Content = CType(ETrickPoints + CType(LEMeld.Content, Integer), String)
             Case "West"
                 WTrickPoints = WTrickPoints + Addpoints
@@ -1765,7 +1765,7 @@ Partial Public Class MainWindow
 
 
         n = 0
-        Dim playvalue As Integer = 0
+        Dim candidateIndex As Integer = 0
         Dim safeLead As Boolean
         ' The planned leads need all four plain suits. Otherwise the card at the end of the hand
         ' is led.
@@ -1776,7 +1776,7 @@ Partial Public Class MainWindow
                 If p.Hand.Cards(x).Suit = lsuit And p.Hand.Cards(x).PlayValue > n Then
                     n = p.Hand.Cards(x).PlayValue
                     vface = p.Hand.Cards(x).FaceVal
-                    playvalue = x
+                    candidateIndex = x
                 End If
             Next
 
@@ -1804,7 +1804,7 @@ Partial Public Class MainWindow
                 End If
             End If
             If safeLead = True Then
-                index = playvalue
+                index = candidateIndex
             End If
 
             Dim TG As Integer = 0
@@ -1823,10 +1823,10 @@ Partial Public Class MainWindow
                     For x = 0 To p.Hand.NumCards - 1
                         If p.Hand.Cards(x).PlayValue > vface Then
                             vface = p.Hand.Cards(x).PlayValue
-                            playvalue = x
+                            candidateIndex = x
                         End If
                     Next x
-                    index = playvalue
+                    index = candidateIndex
                 End If
             End If
             ' Otherwise the highest card of the longest suit is led.
@@ -1834,12 +1834,12 @@ Partial Public Class MainWindow
                 vface = CardGameFramework.FaceValue.Fool
                 For x = 0 To p.Hand.NumCards - 1
                     If p.Hand.Cards(x).PlayValue > vface And p.Hand.Cards(x).Suit = Ssuit Then
-                        playvalue = x
+                        candidateIndex = x
                         vface = p.Hand.Cards(x).PlayValue
                     End If
                 Next x
 
-                index = playvalue
+                index = candidateIndex
             End If
 
         Else
